@@ -121,7 +121,7 @@ Partial Class Form1
         Me.TBoxDay.ImeMode = System.Windows.Forms.ImeMode.Off
         Me.TBoxDay.Location = New System.Drawing.Point(302, 31)
         Me.TBoxDay.Name = "TBoxDay"
-        Me.TBoxDay.PlaceholderText = """今日"" または YYYYMMDD (例: 20240407) スペースで区切って列挙可能"
+        Me.ToolTip1.SetToolTip(Me.TBoxDay, """今日"" または YYYYMMDD (例: 20240407) スペースで区切って列挙可能")
         Me.TBoxDay.Size = New System.Drawing.Size(466, 27)
         Me.TBoxDay.TabIndex = 10
         '
@@ -140,7 +140,7 @@ Partial Class Form1
         Me.TBoxDayOfWeek.ImeMode = System.Windows.Forms.ImeMode.[On]
         Me.TBoxDayOfWeek.Location = New System.Drawing.Point(302, 64)
         Me.TBoxDayOfWeek.Name = "TBoxDayOfWeek"
-        Me.TBoxDayOfWeek.PlaceholderText = "例: 月水金 (スペースで区切らずに列挙する)"
+        Me.ToolTip1.SetToolTip(Me.TBoxDayOfWeek, "例: 月水金 (スペースで区切らずに列挙する)")
         Me.TBoxDayOfWeek.Size = New System.Drawing.Size(466, 27)
         Me.TBoxDayOfWeek.TabIndex = 11
         '
@@ -150,7 +150,7 @@ Partial Class Form1
         Me.TBoxDayOfMonth.ImeMode = System.Windows.Forms.ImeMode.Off
         Me.TBoxDayOfMonth.Location = New System.Drawing.Point(303, 97)
         Me.TBoxDayOfMonth.Name = "TBoxDayOfMonth"
-        Me.TBoxDayOfMonth.PlaceholderText = "DD (例: 15) スペースで区切って列挙可能 (32=末日)"
+        Me.ToolTip1.SetToolTip(Me.TBoxDayOfMonth, "DD (例: 15) スペースで区切って列挙可能 (32=末日)")
         Me.TBoxDayOfMonth.Size = New System.Drawing.Size(465, 27)
         Me.TBoxDayOfMonth.TabIndex = 12
         '
@@ -169,7 +169,7 @@ Partial Class Form1
         Me.TBoxDayOfYear.ImeMode = System.Windows.Forms.ImeMode.Off
         Me.TBoxDayOfYear.Location = New System.Drawing.Point(303, 130)
         Me.TBoxDayOfYear.Name = "TBoxDayOfYear"
-        Me.TBoxDayOfYear.PlaceholderText = "MMDD (例: 415 1025) スペースで区切って列挙可能"
+        Me.ToolTip1.SetToolTip(Me.TBoxDayOfYear, "MMDD (例: 415 1025) スペースで区切って列挙可能")
         Me.TBoxDayOfYear.Size = New System.Drawing.Size(465, 27)
         Me.TBoxDayOfYear.TabIndex = 13
         '
@@ -188,7 +188,7 @@ Partial Class Form1
         Me.TBoxAlarmAt.ImeMode = System.Windows.Forms.ImeMode.Off
         Me.TBoxAlarmAt.Location = New System.Drawing.Point(303, 163)
         Me.TBoxAlarmAt.Name = "TBoxAlarmAt"
-        Me.TBoxAlarmAt.PlaceholderText = "HHDD (例: 715 1530) スペースで区切って列挙可能"
+        Me.ToolTip1.SetToolTip(Me.TBoxAlarmAt, "HHDD (例: 715 1530) スペースで区切って列挙可能")
         Me.TBoxAlarmAt.Size = New System.Drawing.Size(465, 27)
         Me.TBoxAlarmAt.TabIndex = 14
         '
@@ -208,7 +208,7 @@ Partial Class Form1
         Me.TBoxAlarmSound.Location = New System.Drawing.Point(318, 196)
         Me.TBoxAlarmSound.Multiline = True
         Me.TBoxAlarmSound.Name = "TBoxAlarmSound"
-        Me.TBoxAlarmSound.PlaceholderText = "サウンドファイルのフルパス名 ブランクにすると音は鳴らない"
+        Me.ToolTip1.SetToolTip(Me.TBoxAlarmSound, "サウンドファイルのフルパス名 ブランクにすると音は鳴らない")
         Me.TBoxAlarmSound.Size = New System.Drawing.Size(407, 42)
         Me.TBoxAlarmSound.TabIndex = 15
         '
@@ -238,7 +238,7 @@ Partial Class Form1
         Me.TBoxAlarmMessage.Location = New System.Drawing.Point(319, 244)
         Me.TBoxAlarmMessage.Multiline = True
         Me.TBoxAlarmMessage.Name = "TBoxAlarmMessage"
-        Me.TBoxAlarmMessage.PlaceholderText = "表示するメッセージ。改行は ""<br>"""
+        Me.ToolTip1.SetToolTip(Me.TBoxAlarmMessage, "表示するメッセージ。改行は ""<br>""")
         Me.TBoxAlarmMessage.ScrollBars = System.Windows.Forms.ScrollBars.Vertical
         Me.TBoxAlarmMessage.Size = New System.Drawing.Size(449, 50)
         Me.TBoxAlarmMessage.TabIndex = 17

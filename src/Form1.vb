@@ -82,12 +82,12 @@ Public Class Form1
         strSoundPath = strDataFolder & "ValmeZo\TnAlarm\AlarmSound\"
         ' A missing data folder ends the program, since loading and saving assume both folders
         ' exist.
-        If Not Path.Exists(strSoundPath) Then
+        If Not Directory.Exists(strSoundPath) Then
             MsgBox("ユーザーのデータフォルダー内に 'AlarmSound' フォルダーがありません", MsgBoxStyle.OkOnly, "TnAlarm")
             End
         End If
         strInfoPath = strDataFolder & "ValmeZo\TnAlarm\AlarmInfo\"
-        If Not Path.Exists(strInfoPath) Then
+        If Not Directory.Exists(strInfoPath) Then
             MsgBox("ユーザーのデータフォルダー内に 'AlarmInfo' フォルダーがありません", MsgBoxStyle.OkOnly, "TnAlarm")
             End
         End If
@@ -517,7 +517,7 @@ Public Class Form1
                         End If
                         ' ファイルが存在するかをチェック
                         If alarmAlarmSound <> "" Then
-                            If Not Path.Exists(paramvalue) Then
+                            If Not File.Exists(paramvalue) Then
                                 strErr = alarmItemName & ": 「サウンド」として指定されたファイルが見つかりません: " & paramvalue
                                 errors.Add(strErr)
                             End If
@@ -1162,6 +1162,7 @@ Public Class Form1
         ' リストの項目名を新しい名前に置き換える
         bListBoxProcessing = True                   ' リスト項目の変名処理中
         LBoxInfoItemName.Items(LBoxInfoItemName.SelectedIndex) = newName
+        LBoxInfoItemName.SelectedItem = newName     ' 並べ替えで選択位置がずれても、変名した項目を選択する
         bListBoxProcessing = False                  ' リスト項目の変名処理中フラグをクリア
         btnSave.PerformClick()                      ' 内容を保存
     End Sub
@@ -1706,7 +1707,7 @@ Public Class Form1
 
         Public Sub New(filePath As String)
             m_initFilePath = filePath
-            If Path.Exists(filePath) Then
+            If File.Exists(filePath) Then
                 Dim readText As StreamReader = Nothing
                 Dim allText As String = ""
                 Dim strErr As String
@@ -1765,7 +1766,7 @@ Public Class Form1
                 ' Rewrites the whole file from the dictionary on every call.
                 sw = New StreamWriter(m_initFilePath, False, System.Text.Encoding.UTF8)
                 For Each item As KeyValuePair(Of String, String) In m_initInfo
-                    sw.WriteLine(item.Key & "=" & item.Value)
+                    sw.Write(item.Key & "=" & item.Value & vbCrLf)
                 Next
             Catch e As Exception
                 MsgBox("initファイル " & m_initFilePath & " の書き込みでエラーが発生しました: " & vbCrLf & e.Message, vbExclamation, "TnAlarm")

@@ -1,0 +1,81 @@
+Public Class AlarmTests
+    Inherits UiTest
+
+    Private Function AlarmMessage() As TnAlarm.AlarmMessage
+        Return TnAlarm.My.MyProject.Forms.AlarmMessage
+    End Function
+
+    <Fact>
+    Public Sub DueMinute_OpensAlarmWithSound()
+        Dim sound As String = Path.Combine(SoundPath, "bell.wav")
+        File.WriteAllText(sound, "")
+        Dim due As Date = Now.AddMinutes(1)
+        WriteAlarm("朝", "Day = 今日", "AlarmAt = " & due.ToString("HHmm"), "AlarmSound = " & sound, "AlarmMessage = 起きる")
+        Dim f = StartForm1()
+        Dim output As New StringWriter()
+        Dim stdout As TextWriter = Console.Out
+        Console.SetOut(output)
+        Try
+            Assert.True(PumpUntil(Function() f.bAlarmDisplayed AndAlso AlarmMessage().Visible, 70))
+        Finally
+            Console.SetOut(stdout)
+        End Try
+        Assert.Equal(due.ToString("HH:mm:00"), Now.ToString("HH:mm:00"))
+        Assert.Equal("【朝】", AlarmMessage().lblOrigin.Text)
+        Assert.Contains("WMPLib stand-in: play " & sound, output.ToString())
+    End Sub
+
+    <Fact>
+    Public Sub Preview_ShowsSelectedItem()
+        WriteAlarm("朝", "DayOfWeek = 月", "AlarmAt = 700", "AlarmMessage = 起きる<br>時間")
+        Dim f = StartForm1()
+        f.btnPreview.PerformClick()
+        Assert.True(AlarmMessage().Visible)
+        Assert.Equal("起きる" & vbCrLf & "時間", AlarmMessage().lblMessage.Text)
+        Assert.Equal("【朝】", AlarmMessage().lblOrigin.Text)
+        Assert.Matches("^\d{4}/\d\d/\d\d\([日月火水木金土]\) \d\d:\d\d:\d\d$", AlarmMessage().lblDateTime.Text)
+        Assert.Equal(5D, AlarmMessage().nudReinformTime.Value)
+    End Sub
+
+    <Fact>
+    Public Sub Snooze_AddsOneShotItemAndStoresTime()
+        WriteAlarm("朝", "DayOfWeek = 月", "AlarmAt = 700", "AlarmMessage = 起きる")
+        Dim f = StartForm1()
+        f.btnPreview.PerformClick()
+        AlarmMessage().nudReinformTime.Value = 7
+        Dim due As Date = Now.AddMinutes(7)
+        AlarmMessage().btnSnooze.PerformClick()
+        Assert.False(AlarmMessage().Visible)
+        Assert.False(f.bAlarmDisplayed)
+        Dim snooze = f.alarmInfo.Last()
+        Assert.Equal("★再通知: 朝", snooze.alarmItemName)
+        Assert.Equal({due.ToString("yyyyMMdd")}, snooze.day)
+        Assert.Equal({due.ToString("HHmm")}, snooze.alarmAt)
+        Assert.Equal("起きる", snooze.alarmMessage)
+        Assert.Contains("SnoozeTime=7", File.ReadAllText(Path.Combine(DataRoot, "TnAlarm.ini")))
+    End Sub
+
+    <Fact>
+    Public Sub AutoClose_HidesAtChosenSecond()
+        WriteAlarm("朝", "DayOfWeek = 月", "AlarmAt = 700")
+        Dim f = StartForm1()
+        f.rbAutoClose.Checked = True
+        Dim closeAt As Integer = Math.Min(Math.Max((Now.Second \ 10 + 1) * 10, 10), 50)
+        If Now.Second >= 48 Then closeAt = 10
+        f.nudAutoCloseTime.Value = closeAt
+        f.btnPreview.PerformClick()
+        Assert.True(PumpUntil(Function() Not AlarmMessage().Visible, 30))
+        Assert.Equal(closeAt, Now.Second)
+        Assert.False(f.bAlarmDisplayed)
+    End Sub
+
+    <Fact>
+    Public Sub CloseButton_HidesAlarm()
+        WriteAlarm("朝", "DayOfWeek = 月", "AlarmAt = 700")
+        Dim f = StartForm1()
+        f.btnPreview.PerformClick()
+        AlarmMessage().btnClose.PerformClick()
+        Assert.False(AlarmMessage().Visible)
+        Assert.False(f.bAlarmDisplayed)
+    End Sub
+End Class
