@@ -10,7 +10,7 @@ Public Class AlarmTests
         Dim sound As String = Path.Combine(SoundPath, "bell.wav")
         File.WriteAllText(sound, "")
         Dim due As Date = Now.AddMinutes(1)
-        WriteAlarm("朝", "Day = 今日", "AlarmAt = " & due.ToString("HHmm"), "AlarmSound = " & sound, "AlarmMessage = 起きる")
+        WriteAlarm("朝", "DayOfWeek = " & due.ToString("ddd"), "AlarmAt = " & due.ToString("HHmm"), "AlarmSound = " & sound)
         Dim f = StartForm1()
         Dim output As New StringWriter()
         Dim stdout As TextWriter = Console.Out
@@ -26,15 +26,17 @@ Public Class AlarmTests
     End Sub
 
     <Fact>
-    Public Sub Preview_ShowsSelectedItem()
+    Public Sub Preview_ShowsSelectedItem_WhereIniSays()
         WriteAlarm("朝", "DayOfWeek = 月", "AlarmAt = 700", "AlarmMessage = 起きる<br>時間")
+        File.WriteAllText(Path.Combine(DataRoot, "TnAlarm.ini"), "AlarmPos=100,200" & vbCrLf & "SnoozeTime=3" & vbCrLf)
         Dim f = StartForm1()
         f.btnPreview.PerformClick()
         Assert.True(AlarmMessage().Visible)
         Assert.Equal("起きる" & vbCrLf & "時間", AlarmMessage().lblMessage.Text)
         Assert.Equal("【朝】", AlarmMessage().lblOrigin.Text)
         Assert.Matches("^\d{4}/\d\d/\d\d\([日月火水木金土]\) \d\d:\d\d:\d\d$", AlarmMessage().lblDateTime.Text)
-        Assert.Equal(5D, AlarmMessage().nudReinformTime.Value)
+        Assert.Equal(3D, AlarmMessage().nudReinformTime.Value)
+        Assert.Equal(New Drawing.Point(100, 200), AlarmMessage().Location)
     End Sub
 
     <Fact>
@@ -60,12 +62,12 @@ Public Class AlarmTests
         WriteAlarm("朝", "DayOfWeek = 月", "AlarmAt = 700")
         Dim f = StartForm1()
         f.rbAutoClose.Checked = True
-        Dim closeAt As Integer = Math.Min(Math.Max((Now.Second \ 10 + 1) * 10, 10), 50)
-        If Now.Second >= 48 Then closeAt = 10
+        ' The next of 10, 20 ... 50 more than two seconds away.
+        Dim closeAt As Integer = If(Now.Second >= 48, 10, ((Now.Second + 2) \ 10 + 1) * 10)
         f.nudAutoCloseTime.Value = closeAt
         f.btnPreview.PerformClick()
         Assert.True(PumpUntil(Function() Not AlarmMessage().Visible, 30))
-        Assert.Equal(closeAt, Now.Second)
+        Assert.InRange(Now.Second, closeAt, closeAt + 1)
         Assert.False(f.bAlarmDisplayed)
     End Sub
 

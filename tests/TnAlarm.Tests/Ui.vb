@@ -100,10 +100,10 @@ Public MustInherit Class UiTest
             box.Text = CStr(answers.Dequeue())
             f.DialogResult = DialogResult.OK
         Else
-            For Each c As Control In f.Controls
-                Console.WriteLine("  " & c.GetType().FullName & " " & c.Name & " " & c.Text)
-            Next
-            f.DialogResult = DialogResult.Cancel
+            ' A file dialog: the name goes in its editable box, then its Open button is pressed.
+            Dim name As ComboBox = f.Controls.OfType(Of ComboBox)().First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown)
+            name.Text = CStr(answers.Dequeue())
+            CType(f.AcceptButton, Button).PerformClick()
         End If
     End Sub
 
