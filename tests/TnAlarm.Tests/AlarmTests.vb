@@ -16,7 +16,7 @@ Public Class AlarmTests
         Dim stdout As TextWriter = Console.Out
         Console.SetOut(output)
         Try
-            Assert.True(PumpUntil(Function() f.bAlarmDisplayed AndAlso AlarmMessage().Visible, 70))
+            Assert.True(PumpUntil(Function() AlarmMessage().Visible, 70))
         Finally
             Console.SetOut(stdout)
         End Try
@@ -37,6 +37,17 @@ Public Class AlarmTests
         Assert.Matches("^\d{4}/\d\d/\d\d\([日月火水木金土]\) \d\d:\d\d:\d\d$", AlarmMessage().lblDateTime.Text)
         Assert.Equal(3D, AlarmMessage().nudReinformTime.Value)
         Assert.Equal(New Drawing.Point(100, 200), AlarmMessage().Location)
+        ' With unsaved changes it asks first: Cancel shows nothing, No shows the stored item.
+        AlarmMessage().Hide()
+        f.TBoxAlarmMessage.Text = "寝る"
+        Answer(DialogResult.Cancel)
+        f.btnPreview.PerformClick()
+        Assert.False(AlarmMessage().Visible)
+        Answer(DialogResult.No)
+        f.btnPreview.PerformClick()
+        Assert.True(AlarmMessage().Visible)
+        Assert.Equal("起きる" & vbCrLf & "時間", AlarmMessage().lblMessage.Text)
+        Assert.Equal(2, Seen.Count)
     End Sub
 
     <Fact>
