@@ -810,7 +810,8 @@ Public Class Form1
                 End Select
             End If
             ' Set before the exit question so that Form1_Resize, raised by the minimize below,
-            ' does not ask about unsaved changes a second time. Form1_Resize clears it.
+            ' does not ask about unsaved changes a second time. Form1_Resize clears it, and so does
+            ' the Cancel answer, after which no minimize follows.
             bComeFromFormClosing = True
             Dim rc = MsgBox("指定した時刻にアラームを鳴らすには、TnAlarm を起動したままにしてください。" & vbCrLf _
                          & vbCrLf _
@@ -826,6 +827,7 @@ Public Class Form1
                 Exit Sub
             ElseIf rc = vbCancel Then
                 ' フォームを閉じることをキャンセル
+                bComeFromFormClosing = False
                 e.Cancel = True
                 Exit Sub
             End If

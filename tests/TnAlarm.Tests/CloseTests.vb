@@ -49,10 +49,16 @@ Public Class CloseTests
         WriteAlarm("朝", "DayOfWeek = 月", "AlarmAt = 700")
         Dim f = StartForm1()
         f.TBoxAlarmAt.Text = "800"
+        ' No at the save question and Cancel at the exit question keep the window, and the
+        ' change; a minimise after that still asks.
+        Answer(DialogResult.No, DialogResult.Cancel)
+        f.Close()
+        Assert.False(f.IsDisposed)
         Answer(DialogResult.Yes)
         f.WindowState = FormWindowState.Minimized
         Pump(300)
-        Assert.Single(Seen)
+        Assert.Equal(3, Seen.Count)
+        Assert.Contains("上書き保存しますか?", Seen(2))
         Assert.Contains("AlarmAt = 800", ReadAlarm("朝"))
     End Sub
 End Class
