@@ -15,6 +15,7 @@ Public MustInherit Class UiTest
     Protected ReadOnly Seen As New List(Of String)
     Private ReadOnly answers As New Queue(Of Object)
     Private ReadOnly answered As New List(Of Form)
+    Private ReadOnly started As New List(Of TnAlarm.Form1)
     Private WithEvents user As New Timer With {.Interval = 50}
 
     Protected Sub New()
@@ -42,6 +43,7 @@ Public MustInherit Class UiTest
     Protected Function StartForm1() As TnAlarm.Form1
         Dim f As TnAlarm.Form1 = TnAlarm.My.MyProject.Forms.Form1
         f.Show()
+        started.Add(f)
         Pump(200)
         Return f
     End Function
@@ -109,8 +111,12 @@ Public MustInherit Class UiTest
 
     Public Sub Dispose() Implements IDisposable.Dispose
         user.Dispose()
+        ' The program ends when its main form closes; here each started form's clock is stopped,
+        ' closed or not, so that none acts on a later test's forms.
+        For Each f In started
+            f.mainTimer.Stop()
+        Next
         Dim forms = TnAlarm.My.MyProject.Forms
-        If forms.m_Form1 IsNot Nothing Then forms.m_Form1.mainTimer.Stop()
         forms.Form1 = Nothing
         forms.AlarmMessage = Nothing
         forms.Form2 = Nothing
