@@ -32,6 +32,7 @@ Public Class Form1
     Public prevTime As Date
 
     Public Const PAUSED_CHAR As String = "×"
+    Public Const SNOOZE_PREFIX As String = "★再通知: "   ' SetSnooze の再通知項目の名前の先頭（再読込でも消さない）
     Public numLoadedInfo As Integer = 0       ' 読み込んだ有効な設定の数
     Public numPausedInfo As Integer = 0       ' 読み込んだ無効な設定の数
     Public bListBoxProcessing                 ' 現在リストボックスの処理中かどうか(SelectedIndex の値変更を無視するため)
@@ -854,7 +855,7 @@ Public Class Form1
 
         ' Drops the first and last characters, the brackets added in DisplayAlarm: "【朝】" becomes
         ' "朝".
-        snoozeInfo.alarmItemName = "★再通知: " & orgOrigin.Substring(1, orgOrigin.Length - 2)
+        snoozeInfo.alarmItemName = SNOOZE_PREFIX & orgOrigin.Substring(1, orgOrigin.Length - 2)
         snoozeInfo.alarmEnabled = True
         snoozeInfo.day = dayList
         snoozeInfo.dayOfMonth = dayOfMonthList
@@ -1100,7 +1101,7 @@ Public Class Form1
         SaveAlarmInfoToFile(info)
 
         ' それで一旦リセット
-        alarmInfo.Clear()
+        alarmInfo.RemoveAll(Function(item) Not item.alarmItemName.StartsWith(SNOOZE_PREFIX))
         LoadAlarmInfo()
 
         ' 保存直前に選択されていたアイテムを選択する
@@ -1254,7 +1255,7 @@ Public Class Form1
         End Try
 
         ' それで一旦リセット
-        alarmInfo.Clear()
+        alarmInfo.RemoveAll(Function(item) Not item.alarmItemName.StartsWith(SNOOZE_PREFIX))
         LoadAlarmInfo()
 
     End Sub
@@ -1278,7 +1279,7 @@ Public Class Form1
                 End Try
 
                 ' それで一旦リセット
-                alarmInfo.Clear()
+                alarmInfo.RemoveAll(Function(item) Not item.alarmItemName.StartsWith(SNOOZE_PREFIX))
                 LoadAlarmInfo()
             Case vbNo
                 Exit Sub
@@ -1302,7 +1303,7 @@ Public Class Form1
         info.alarmEnabled = True
 
         SaveAlarmInfoToFile(info)               ' 保存
-        alarmInfo.Clear()
+        alarmInfo.RemoveAll(Function(item) Not item.alarmItemName.StartsWith(SNOOZE_PREFIX))
         LoadAlarmInfo()                         ' 再読込
 
         ' 一旦先頭の "×" を除いた状態で選択状態にする
@@ -1337,12 +1338,12 @@ Public Class Form1
 
         ' アラームを休止状態にする
         Dim info As alarmInfoItem
-        LoadAlarmInfoFromGUI(info)              ' いったん現在の GUI 状況を info に保存
+        info = GetNamedInfoItem(curName)        ' 保存済みの設定を info に読む（[いいえ] の変更は書かない）
 
         info.alarmEnabled = False
 
         SaveAlarmInfoToFile(info)               ' 保存
-        alarmInfo.Clear()
+        alarmInfo.RemoveAll(Function(item) Not item.alarmItemName.StartsWith(SNOOZE_PREFIX))
         LoadAlarmInfo()                         ' 再読込
 
         ' 一旦先頭の "×" を加えた状態で選択状態にする

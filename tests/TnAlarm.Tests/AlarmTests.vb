@@ -66,6 +66,9 @@ Public Class AlarmTests
         Assert.Equal({due.ToString("HHmm")}, snooze.alarmAt)
         Assert.Equal("起きる", snooze.alarmMessage)
         Assert.Contains("SnoozeTime=7", File.ReadAllText(Path.Combine(DataRoot, "TnAlarm.ini")))
+        ' A reload of the files keeps the snooze.
+        f.btnPause.PerformClick()
+        Assert.Contains(snooze, f.alarmInfo)
     End Sub
 
     <Fact>

@@ -144,6 +144,9 @@ Public Class EditTests
     Public Sub PauseThenResume_RewritesEnabled()
         WriteAlarm("朝", "DayOfWeek = 月", "AlarmAt = 700")
         Dim f = StartForm1()
+        ' Edits answered No are not written.
+        f.TBoxAlarmAt.Text = "800"
+        Answer(DialogResult.No)
         f.btnPause.PerformClick()
         Assert.StartsWith("Enabled = False" & vbCrLf, ReadAlarm("朝"))
         Assert.Contains("AlarmAt = 700", ReadAlarm("朝"))
