@@ -1685,7 +1685,7 @@ Public Class Form1
         End If
     End Sub
 
-    Private Sub Button1_Click(sender As Object, e As EventArgs) Handles btnHelp.Click
+    Private Sub btnHelp_Click(sender As Object, e As EventArgs) Handles btnHelp.Click
         Try
             ' The guide is read from the program folder. Form2 is shown even when loading the
             ' guide failed.
