@@ -629,7 +629,7 @@ Public Class Form1
         Dim itemName As String = info.alarmItemName
         If Not info.alarmEnabled Then
             ' 無効な設定は先頭に "×" をつける
-            itemName = "×" & itemName
+            itemName = PAUSED_CHAR & itemName
             ' 休止ボタンは無効
             btnPause.Enabled = False
             ' 再開ボタンは有効
