@@ -35,7 +35,7 @@ Public Class Form1
     Public Const SNOOZE_PREFIX As String = "★再通知: "   ' SetSnooze の再通知項目の名前の先頭（再読込でも消さない）
     Public numLoadedInfo As Integer = 0       ' 読み込んだ有効な設定の数
     Public numPausedInfo As Integer = 0       ' 読み込んだ無効な設定の数
-    Public bListBoxProcessing                 ' 現在リストボックスの処理中かどうか(SelectedIndex の値変更を無視するため)
+    Public bListBoxProcessing As Boolean      ' 現在リストボックスの処理中かどうか(SelectedIndex の値変更を無視するため)
     Public prevItemName As String             ' 前回選択されていたアイテム名
     Public curItemName As String              ' 今回選択されたアイテム名
     Public bComeFromNew As Boolean            ' 現在新規ボタン押下の処理中である
@@ -197,7 +197,7 @@ Public Class Form1
                     ' Visual Basic treats Nothing as equal to an empty string here. An item whose
                     ' dayOfWeek was never set, such as the entries built in SetSnooze, fails the
                     ' first test, and AndAlso skips the Contains call.
-                    If (alarmItem.dayOfWeek <> "") = True AndAlso (alarmItem.dayOfWeek.Contains(nowTime.ToString("ddd"))) Then
+                    If (alarmItem.dayOfWeek <> "") AndAlso (alarmItem.dayOfWeek.Contains(nowTime.ToString("ddd"))) Then
                         toAlarm = True
                     End If
                     If (alarmItem.dayOfMonth.Count > 0) Then
@@ -798,7 +798,7 @@ Public Class Form1
         If e.CloseReason = CloseReason.UserClosing Then
             If bDirtyAll Then
                 Select Case (MsgBox("現在のアラーム設定項目【" & LBoxInfoItemName.SelectedItem & "】に変更が加えられています。" & vbCrLf _
-                            & "上書き保存しますか?", MsgBoxStyle.YesNoCancel Or vbOKOnly, "TnAlarm"))
+                            & "上書き保存しますか?", MsgBoxStyle.YesNoCancel, "TnAlarm"))
                     Case vbYes
                         ' 保存してからフォームを閉じる
                         btnSave.PerformClick()
@@ -819,7 +819,7 @@ Public Class Form1
                          & "TnAlarm を終了してよろしいですか?" & vbCrLf _
                          & "　　終了する => [はい]" & vbCrLf _
                          & "　　最小化する => [いいえ]" & vbCrLf _
-                         & "　　今のまま => [キャンセル]", MsgBoxStyle.YesNoCancel Or vbOKOnly, "TnAlarm")
+                         & "　　今のまま => [キャンセル]", MsgBoxStyle.YesNoCancel, "TnAlarm")
             If rc = vbNo Then
                 ' 最小化する
                 Me.WindowState = FormWindowState.Minimized
@@ -878,7 +878,7 @@ Public Class Form1
 
         If (bDirtyAll) Then
             Select Case (MsgBox("現在のアラーム設定項目【" & LBoxInfoItemName.SelectedItem & "】に変更が加えられています。" & vbCrLf _
-                            & "上書き保存しますか?", MsgBoxStyle.YesNoCancel Or vbOKOnly, "TnAlarm"))
+                            & "上書き保存しますか?", MsgBoxStyle.YesNoCancel, "TnAlarm"))
                 Case vbYes
                     ' 保存してから表示する
                     btnSave.PerformClick()
@@ -916,7 +916,7 @@ Public Class Form1
             curItemName = CStr(LBoxInfoItemName.SelectedItem)      ' 今回選択されたアイテム名セット
             ' 前回の設定 prevAlarmItemName の GUI 上の内容が変更されている
             Select Case (MsgBox("アラーム設定項目【" & prevItemName & "】の内容が変更されています。" _
-                      & vbCrLf & "上書き保存しますか?", MsgBoxStyle.YesNoCancel Or vbOKOnly, "TnAlarm"))
+                      & vbCrLf & "上書き保存しますか?", MsgBoxStyle.YesNoCancel, "TnAlarm"))
                 Case vbYes
                     ' 保存してから元の設定に戻り、その後もとの選択に戻る
                     bListBoxProcessing = True
@@ -936,8 +936,6 @@ Public Class Form1
         End If
 
         itemStr = LBoxInfoItemName.SelectedItem
-        info = New alarmInfoItem   '空のアイテム
-
         info = GetNamedInfoItem(itemStr)        ' 現在選択されたアラーム設定を info に読み込んで
         DisplayAlarmInfoToGUI(info)              ' GUIに反映
 
@@ -963,22 +961,22 @@ Public Class Form1
         End If
 
         ' すべての info の名前とマッチするなら、それを選択
-        For Each info As TnAlarm.Form1.alarmInfoItem In alarmInfo
+        For Each info As alarmInfoItem In alarmInfo
             If (info.alarmItemName = findName) Then
                 Return info
             End If
         Next
 
         ' ヒットしなかった場合は、空のAlarmInfoを返す
-        GetNamedInfoItem = New Form1.alarmInfoItem With {.alarmEnabled = True,
-                                                       .alarmItemName = "",
-                                                       .day = New List(Of String),
-                                                       .dayOfWeek = "",
-                                                       .dayOfMonth = New List(Of String),
-                                                       .dayOfYear = New List(Of String),
-                                                       .alarmAt = New List(Of String),
-                                                       .alarmSound = "",
-                                                       .alarmMessage = ""}
+        GetNamedInfoItem = New alarmInfoItem With {.alarmEnabled = True,
+                                                 .alarmItemName = "",
+                                                 .day = New List(Of String),
+                                                 .dayOfWeek = "",
+                                                 .dayOfMonth = New List(Of String),
+                                                 .dayOfYear = New List(Of String),
+                                                 .alarmAt = New List(Of String),
+                                                 .alarmSound = "",
+                                                 .alarmMessage = ""}
     End Function
 
     '---------------------------------------------------------------------
@@ -1005,7 +1003,7 @@ Public Class Form1
         Dim strInvalidChar As String
         If (bDirtyAll) Then
             Select Case MsgBox("現在のアラーム設定項目【" & LBoxInfoItemName.SelectedItem & "】に変更が加えられています。" & vbCrLf _
-                            & "上書き保存しますか?", MsgBoxStyle.YesNoCancel Or vbOKOnly, "TnAlarm")
+                            & "上書き保存しますか?", MsgBoxStyle.YesNoCancel, "TnAlarm")
                 Case vbYes
                     ' 保存してから新規アイテム追加
                     btnSave.PerformClick()
@@ -1181,7 +1179,7 @@ Public Class Form1
 
         If (bDirtyAll) Then
             Select Case MsgBox("現在のアラーム設定項目に変更が加えられています。" & vbCrLf _
-                         & "上書き保存しますか?", MsgBoxStyle.YesNoCancel Or vbOKOnly, "TnAlarm")
+                         & "上書き保存しますか?", MsgBoxStyle.YesNoCancel, "TnAlarm")
                 Case vbYes
                     ' 保存してから名前変更
                     btnSave.PerformClick()
@@ -1322,7 +1320,7 @@ Public Class Form1
 
         If (bDirtyAll) Then
             Select Case (MsgBox("現在のアラーム設定項目【" & LBoxInfoItemName.SelectedItem & "】に変更が加えられています。" & vbCrLf _
-                            & "上書き保存しますか?", MsgBoxStyle.YesNoCancel Or vbOKOnly, "TnAlarm"))
+                            & "上書き保存しますか?", MsgBoxStyle.YesNoCancel, "TnAlarm"))
                 Case vbYes
                     ' 保存してから休止する
                     btnSave.PerformClick()
@@ -1655,7 +1653,7 @@ Public Class Form1
                 ' Only Yes and No are offered, because the window is already minimized and this
                 ' cannot undo it.
                 Select Case MsgBox("現在のアラーム設定項目【" & LBoxInfoItemName.SelectedItem & "】に変更が加えられています。" & vbCrLf _
-                            & "上書き保存しますか?", MsgBoxStyle.YesNo Or vbOKOnly, "TnAlarm")
+                            & "上書き保存しますか?", MsgBoxStyle.YesNo, "TnAlarm")
                     Case vbYes
                         ' 保存してから最小化
                         btnSave.PerformClick()
@@ -1701,10 +1699,10 @@ Public Class Form1
     '-------------------------------------------------------------------
     Public Class InitFile
         Private m_initInfo As Dictionary(Of String, String) = New Dictionary(Of String, String)
-        Private m_initFilePath
+        Private m_initFilePath As String
         Public ReadOnly Property initFilePath As String
             Get
-                Return CStr(m_initFilePath)
+                Return m_initFilePath
             End Get
         End Property
 
