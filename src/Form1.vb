@@ -467,8 +467,6 @@ Public Class Form1
                                     strErr = alarmItemName & ": 「毎年」の指定は3～4桁の数字でなければなりません: " & td
                                     errors.Add(strErr)
                                 Else
-                                    Dim iMonth As Integer = Val(td.Substring(0, 2))
-                                    Dim iDay As Integer = Val(td.Substring(2, 2))
                                     Dim testDate As Date
                                     Dim bValDate As Boolean = Date.TryParse(td.Substring(0, 2) & "/" & td.Substring(2, 2), testDate)
                                     If Not bValDate Then
@@ -602,7 +600,6 @@ Public Class Form1
 
             ' エラーがあれば一覧に追加
             If errors.Count > 0 Then
-                Dim errStr As String = "エラー: 【" & alarmItemName & "】" & vbCrLf & ListToText(errors)
                 infoList.Add("Error: " & fileName)
             End If
         Next
