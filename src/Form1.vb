@@ -687,7 +687,7 @@ Public Class Form1
     End Sub
 
     '----------------------------------------------------------------------
-    '   TValueList の中身を GUI 用に表示
+    '   valueList の中身を GUI 用に表示
     '----------------------------------------------------------------------
     Public Function ValueListToTextForGUI(valueList As List(Of String)) As String
         Dim ret As String = ""
@@ -706,7 +706,7 @@ Public Class Form1
     End Function
 
     '----------------------------------------------------------------------
-    '   TValueList の中身を GUI 用に表示 （3桁の時刻・日付の先頭ゼロを除く）
+    '   valueList の中身を GUI 用に表示 （3桁の時刻・日付の先頭ゼロを除く）
     '----------------------------------------------------------------------
     Public Function ValueListToTextForDisplay(valueList As List(Of String)) As String
         If valueList Is Nothing Then
@@ -741,7 +741,7 @@ Public Class Form1
     End Function
 
     '----------------------------------------------------------------------
-    '   TValueList の中身を、保存用に表示 （3桁の時刻・日付の先頭ゼロを除く）
+    '   valueList の中身を、保存用に表示 （3桁の時刻・日付の先頭ゼロを除く）
     '----------------------------------------------------------------------
     Public Function ValueListToTextForSave(valueList As List(Of String)) As String
         Dim ret As String = ""
@@ -911,7 +911,7 @@ Public Class Form1
         ' bComeFromNew is set.
         If Not bComeFromNew AndAlso bDirtyAll Then
             curItemName = CStr(LBoxInfoItemName.SelectedItem)      ' 今回選択されたアイテム名セット
-            ' 前回の設定 prevAlarmItemName の GUI 上の内容が変更されている
+            ' 前回の設定 prevItemName の GUI 上の内容が変更されている
             Select Case (MsgBox("アラーム設定項目【" & prevItemName & "】の内容が変更されています。" _
                       & vbCrLf & "上書き保存しますか?", MsgBoxStyle.YesNoCancel, "TnAlarm"))
                 Case vbYes
